@@ -77,25 +77,35 @@ Public Class Form1
         If Len(ans) = 0 Then
             Dim tmp4() As String
             tmp4 = Split(TextBox2.Text, "/")
-            TextBox3.Text = "http://" & tmp4(2)
+            If UBound(tmp4) >= 2 Then TextBox3.Text = "http://" & tmp4(2)
         Else
             TextBox3.Text = ans
         End If
 
         f = New IO.FileStream(htmlfile, IO.FileMode.Create, IO.FileAccess.Write)
-        Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(TextBox2.Text)
-        Dim resp As System.Net.WebResponse = request.GetResponse()
-        Dim reader As System.IO.Stream = resp.GetResponseStream
+        Dim request As System.Net.WebRequest
+        Dim resp As System.Net.WebResponse = Nothing
+        Dim reader As System.IO.Stream
         ReDim Buff(1000)
-        Do
-            BytesRead = reader.Read(Buff, 0, 1000)
-            If BytesRead = 0 Then
-                Exit Do
-            End If
-            f.Write(Buff, 0, BytesRead)
-        Loop
-        resp.Close()
-        f.Close()
+        Try
+            request = System.Net.WebRequest.Create(TextBox2.Text)
+            resp = request.GetResponse()
+            reader = resp.GetResponseStream
+            Do
+                BytesRead = reader.Read(Buff, 0, 1000)
+                If BytesRead = 0 Then
+                    Exit Do
+                End If
+                f.Write(Buff, 0, BytesRead)
+            Loop
+        Catch ex As Exception
+            If TypeOf ex Is System.Net.WebException Then resp = CType(ex, System.Net.WebException).Response
+            MsgBox(ex.Message)
+            Exit Sub
+        Finally
+            If resp IsNot Nothing Then resp.Close()
+            f.Close()
+        End Try
 
         f = New IO.FileStream(htmlfile, IO.FileMode.Open)
         Dim f1s As New IO.StreamReader(f, System.Text.Encoding.Default)
@@ -111,9 +121,9 @@ Public Class Form1
             pass = Replace(pass, "../", "")
             pass = Replace(pass, "./", "")
             If r1.Checked = True Then
-                tmp1 = Split(pass, "<img src=")
+                tmp1 = Split(pass, "<img src=", , CompareMethod.Text)
             Else
-                tmp1 = Split(pass, "<a href=")
+                tmp1 = Split(pass, "<a href=", , CompareMethod.Text)
             End If
             ' Only the first matching tag on each line is used.
             If tmp1.Length > 1 Then
@@ -134,7 +144,7 @@ Public Class Form1
                             linelocal = "c:\" & TextBox4.Text & i & "." & line
                             If r1.Checked = True Then
                                 ' The URL is the collection key, so a repeated URL throws on Add,
-                                ' lands in the empty Catch and is neither listed nor downloaded.
+                                ' lands in the Catch below and is neither listed nor downloaded.
                                 ' The counter has already advanced, so file numbers can skip.
                                 d.Add(tmp3(0) & "," & linelocal, tmp3(0))
                             Else
@@ -159,7 +169,9 @@ Public Class Form1
                         End If
 
                     Catch ex As Exception
-
+                        ' A failed download is closed and not listed; a repeat keeps its first entry.
+                        If fx IsNot Nothing Then fx.Close()
+                        If d.Contains(tmp3(0)) AndAlso d(tmp3(0)) = tmp3(0) & "," & linelocal Then d.Remove(tmp3(0))
                     End Try
                 End If
             End If

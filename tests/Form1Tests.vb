@@ -24,8 +24,8 @@ Public Class Form1Tests
                    End Sub)
     End Sub
 
-    ' An empty answer takes the address's host; a repeat and a long extension are skipped;
-    ' only the first tag of a line counts.
+    ' A page that can't be had is reported. An empty answer takes the address's host; a repeat and
+    ' a long extension are skipped; only the first tag of a line counts.
     <Fact>
     Public Sub LoadInImageModeSavesAndListsEachImageOnce()
         Dim page = "<html><body>" & vbLf &
@@ -37,8 +37,10 @@ Public Class Form1Tests
         Serve("/images.html", Text.Encoding.ASCII.GetBytes(page))
         Serve("/one.gif", {1, 1}) : Serve("/img/two.png", {2, 2}) : Serve("/three.jpg", {3, 3})
         RunProgram(Sub(form)
+                       form.TextBox2.Text = Site & "/gone.html"
+                       Assert.Equal(1, Load(form, ""))
                        form.TextBox2.Text = Site & "/images.html"
-                       Load(form, "")
+                       Assert.Equal(0, Load(form, ""))
                        Assert.Equal(Site, form.TextBox3.Text)
                        Assert.Equal(page, File.ReadAllText("c:\web.htm"))
                        AssertRows(form, {Site & "/one.gif", "c:\abc1.gif"}, {Site & "/img/two.png", "c:\abc2.png"}, {Site & "/three.jpg", "c:\abc4.jpg"})
@@ -84,20 +86,24 @@ Public Class Form1Tests
         Next
     End Sub
 
-    ' Presses Load and answers the base-href box with the given text.
-    Private Shared Sub Load(form As requestwebimage.Form1, baseHref As String)
+    ' Presses Load, answers the base-href box with the given text and returns how many messages it closed.
+    Private Shared Function Load(form As requestwebimage.Form1, baseHref As String) As Integer
+        Dim messages = 0
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick,
             Sub()
-                Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal)
+                Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal AndAlso f.Visible)
                 If box Is Nothing Then Return
-                timer.Stop()
-                box.Controls.OfType(Of TextBox).Single().Text = baseHref
+                Dim answer = box.Controls.OfType(Of TextBox).SingleOrDefault()
+                If answer Is Nothing Then messages += 1 : box.Close() : Return
+                answer.Text = baseHref
                 box.AcceptButton.PerformClick()
             End Sub
         timer.Start()
         form.Button1.PerformClick()
-    End Sub
+        timer.Stop()
+        Return messages
+    End Function
 
     ' Starts the program as its start does, then runs the test on its window's thread.
     Private Shared Sub RunProgram(test As Action(Of requestwebimage.Form1))
