@@ -47,13 +47,13 @@ Public Class Form1
 
     Private Sub DataGridView1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
         Try
-            Dim a As Integer
-            a = Val(DataGridView1.CurrentRow.Index.ToString)
+            Dim rowIndex As Integer
+            rowIndex = Val(DataGridView1.CurrentRow.Index.ToString)
 
             If r1.Checked = True Then
-                WebBrowser1.Url = New Uri(DataGridView1.Rows(a).Cells(2).Value)
+                WebBrowser1.Url = New Uri(DataGridView1.Rows(rowIndex).Cells(2).Value)
             Else
-                WebBrowser1.Url = New Uri(DataGridView1.Rows(a).Cells(1).Value)
+                WebBrowser1.Url = New Uri(DataGridView1.Rows(rowIndex).Cells(1).Value)
             End If
         Catch ex As Exception
 
@@ -70,7 +70,7 @@ Public Class Form1
         Dim f As System.IO.FileStream
         Dim fx As System.IO.FileStream
 
-        Dim myInt As Int32
+        Dim rowIndex As Int32
         Dim i As Integer
         Dim ans As String
         ans = InputBox("Press OK for default or type your href" & vbLf & "Sample is " & vbLf & "+ http://www.sample-site.example" & vbLf & "+ http://www.sample-site.example/ipic")
@@ -108,22 +108,22 @@ Public Class Form1
         End Try
 
         f = New IO.FileStream(htmlfile, IO.FileMode.Open)
-        Dim f1s As New IO.StreamReader(f, System.Text.Encoding.Default)
+        Dim pageReader As New IO.StreamReader(f, System.Text.Encoding.Default)
         i = 0
         Dim d As New Collection
-        Dim line, linelocal, pass As String
-        While f1s.Peek >= 0
+        Dim extension, localFile, pageLine As String
+        While pageReader.Peek >= 0
             ' Quotes are removed so that src="x" and src='x' both match the split patterns below
             ' and leave the bare address before ">" or a space.
-            pass = Replace(f1s.ReadLine, """", "")
-            pass = Replace(pass, "'", "")
+            pageLine = Replace(pageReader.ReadLine, """", "")
+            pageLine = Replace(pageLine, "'", "")
             ' Relative prefixes are dropped so the path can be appended straight to the base href.
-            pass = Replace(pass, "../", "")
-            pass = Replace(pass, "./", "")
+            pageLine = Replace(pageLine, "../", "")
+            pageLine = Replace(pageLine, "./", "")
             If r1.Checked = True Then
-                tmp1 = Split(pass, "<img src=", , CompareMethod.Text)
+                tmp1 = Split(pageLine, "<img src=", , CompareMethod.Text)
             Else
-                tmp1 = Split(pass, "<a href=", , CompareMethod.Text)
+                tmp1 = Split(pageLine, "<a href=", , CompareMethod.Text)
             End If
             ' Only the first matching tag on each line is used.
             If tmp1.Length > 1 Then
@@ -134,26 +134,26 @@ Public Class Form1
                         tmp3(0) = TextBox3.Text & "/" & tmp3(0)
                     End If
                     Try
-                        line = Split(tmp3(0), ".")(Split(tmp3(0), ".").Length - 1)
+                        extension = Split(tmp3(0), ".")(Split(tmp3(0), ".").Length - 1)
                         ' Only extensions of four characters or fewer count, so "page.php?id=1"
                         ' (segment "php?id=1") is skipped.
-                        If Len(line) <= 4 Then
+                        If Len(extension) <= 4 Then
                             i = i + 1
                             ' The local name is the drive root, the Filename box, the counter and
                             ' the extension, for example "c:\abc3.gif".
-                            linelocal = "c:\" & TextBox4.Text & i & "." & line
+                            localFile = "c:\" & TextBox4.Text & i & "." & extension
                             If r1.Checked = True Then
                                 ' The URL is the collection key, so a repeated URL throws on Add,
                                 ' lands in the Catch below and is neither listed nor downloaded.
                                 ' The counter has already advanced, so file numbers can skip.
-                                d.Add(tmp3(0) & "," & linelocal, tmp3(0))
+                                d.Add(tmp3(0) & "," & localFile, tmp3(0))
                             Else
                                 d.Add(tmp3(0), tmp3(0))
                                 ' Link mode only lists addresses and never downloads.
                                 Continue While
                             End If
                             
-                            fx = New IO.FileStream(linelocal, IO.FileMode.Create, IO.FileAccess.Write)
+                            fx = New IO.FileStream(localFile, IO.FileMode.Create, IO.FileAccess.Write)
                             request = System.Net.WebRequest.Create(tmp3(0))
                             resp = request.GetResponse()
                             reader = resp.GetResponseStream
@@ -171,7 +171,7 @@ Public Class Form1
                     Catch ex As Exception
                         ' A failed download is closed and not listed; a repeat keeps its first entry.
                         If fx IsNot Nothing Then fx.Close()
-                        If d.Contains(tmp3(0)) AndAlso d(tmp3(0)) = tmp3(0) & "," & linelocal Then d.Remove(tmp3(0))
+                        If d.Contains(tmp3(0)) AndAlso d(tmp3(0)) = tmp3(0) & "," & localFile Then d.Remove(tmp3(0))
                     End Try
                 End If
             End If
@@ -180,12 +180,12 @@ Public Class Form1
         Dim s As Object
         For Each s In d
             ' Rows are only appended, so the old count is the new row's index.
-            myInt = DataGridView1.Rows.Count
+            rowIndex = DataGridView1.Rows.Count
             DataGridView1.Rows.Add()
-            DataGridView1.Rows(myInt).Cells(0).Value = myInt + 1
-            DataGridView1.Rows(myInt).Cells(1).Value = Split(s, ",")(0)
+            DataGridView1.Rows(rowIndex).Cells(0).Value = rowIndex + 1
+            DataGridView1.Rows(rowIndex).Cells(1).Value = Split(s, ",")(0)
             If r1.Checked = True Then
-                DataGridView1.Rows(myInt).Cells(2).Value = Split(s, ",")(1)
+                DataGridView1.Rows(rowIndex).Cells(2).Value = Split(s, ",")(1)
             End If
         Next
 
