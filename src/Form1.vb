@@ -48,7 +48,7 @@ Public Class Form1
     Private Sub DataGridView1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
         Try
             Dim rowIndex As Integer
-            rowIndex = Val(DataGridView1.CurrentRow.Index.ToString)
+            rowIndex = DataGridView1.CurrentRow.Index
 
             If r1.Checked = True Then
                 WebBrowser1.Url = New Uri(DataGridView1.Rows(rowIndex).Cells(2).Value)
